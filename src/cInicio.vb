@@ -167,7 +167,7 @@ Public Class cInicio
                         End While
                         dr.Close()
                         Conec.Close()
-                        Dim MenuInv As New vInvFijo
+                        Dim MenuInv As New vFichas
                         MenuInv.NomFicha = sNomf
                         MenuInv.CodigoFicha(lNumeroFicha)
                         MenuInv.NoCargues = True

@@ -1,0 +1,43 @@
+Imports System.Data.SqlServerCe
+
+''' <summary>
+''' The axis screen fixed on the axis whose mguid is ID. MuestraDatos shows it, and shows it again
+''' once vCarreteras's own Load has run; an ID with no row shows empty fields.
+''' </summary>
+Public Class vCarreterasFijo
+    Inherits vCarreteras
+
+    Public ID As Long
+
+    Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
+        MyBase.OnLoad(e)
+        MuestraDatos()
+    End Sub
+
+    Public Sub MuestraDatos()
+        Dim Tipos() As String = {"Autopista", "Autovia", "Via Rapida", "Carretera Concencional"}
+        Dim Conex As New SqlCeConnection("data source=\My Documents\InventarioP.sdf")
+        Conex.Open()
+        Dim Comando As New SqlCeCommand("SELECT * FROM Ejes WHERE mGuid = @Id", Conex)
+        Comando.Parameters.Add(New SqlCeParameter("@Id", ID))
+        Dim Datos As SqlCeDataReader = Comando.ExecuteReader()
+        tGuid.Text = ""
+        tNombre.Text = ""
+        tPKIni.Value = 0
+        tDistIni.Value = 0
+        tPKFin.Value = 0
+        tDistFin.Value = 0
+        cTipo.Text = ""
+        Do While Datos.Read
+            tGuid.Text = Datos("mguid")
+            tNombre.Text = Datos("Nombre")
+            tPKIni.Value = Datos("PKInicial")
+            tDistIni.Value = Datos("MetrosInicial")
+            tPKFin.Value = Datos("PKFinal")
+            tDistFin.Value = Datos("MetrosFinal")
+            If Datos("Tipo") >= 0 And Datos("Tipo") <= 3 Then cTipo.Text = Tipos(Datos("Tipo"))
+        Loop
+        Datos.Close()
+        Conex.Close()
+    End Sub
+End Class
