@@ -4,7 +4,8 @@ Public Class cCierrate
     Const WM_SYSCOMMAND As Integer = 274
     Const SC_CLOSE As Integer = 61536
 
-    Public Declare Function FindWindow Lib "coredll.dll" (ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
+    ' A Declare passes a String as VB's by-reference string, which Mono cannot marshal from Nothing.
+    Public Declare Function FindWindow Lib "coredll.dll" (<Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
 
     Public Declare Function SetForegroundWindow Lib "coredll.dll" (ByVal hWnd As IntPtr) As Boolean
 

@@ -23,18 +23,18 @@ Public Class vCarreterasFijo
         Dim Datos As SqlCeDataReader = Comando.ExecuteReader()
         tGuid.Text = ""
         tNombre.Text = ""
-        tPKIni.Value = 0
-        tDistIni.Value = 0
-        tPKFin.Value = 0
-        tDistFin.Value = 0
+        tPKIni.Text = 0
+        tDistIni.Text = 0
+        tPKFin.Text = 0
+        tDistFin.Text = 0
         cTipo.Text = ""
         Do While Datos.Read
             tGuid.Text = Datos("mguid")
             tNombre.Text = Datos("Nombre")
-            tPKIni.Value = Datos("PKInicial")
-            tDistIni.Value = Datos("MetrosInicial")
-            tPKFin.Value = Datos("PKFinal")
-            tDistFin.Value = Datos("MetrosFinal")
+            tPKIni.Text = Datos("PKInicial")
+            tDistIni.Text = Datos("MetrosInicial")
+            tPKFin.Text = Datos("PKFinal")
+            tDistFin.Text = Datos("MetrosFinal")
             If Datos("Tipo") >= 0 And Datos("Tipo") <= 3 Then cTipo.Text = Tipos(Datos("Tipo"))
         Loop
         Datos.Close()

@@ -59,7 +59,7 @@ Module Dispositivo
                     If Caja.GetType().Name = "MessageBoxForm" AndAlso Caja.Visible Then
                         Mensajes.Add(CStr(Caja.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Caja)))
                         For Each Boton As Button In Caja.Controls.OfType(Of Button)()
-                            If Boton.DialogResult = respuesta Or Caja.Controls.Count = 1 Then Boton.PerformClick() : Exit For
+                            If Boton.Text = respuesta.ToString() Then Boton.PerformClick() : Exit For
                         Next
                     End If
                 Next
@@ -68,18 +68,47 @@ Module Dispositivo
         Return Reloj
     End Function
 
-    ''' <summary>Runs paso on the message loop once a form of type T is shown.</summary>
-    Sub AlAbrirse(Of T As Form)(ByVal paso As Action(Of T))
+    ''' <summary>
+    ''' Runs arranque, and paso on its message loop once a form of type T is shown. A failure in
+    ''' paso or in the loop, or a form still open 5 s after paso, closes the forms and fails once
+    ''' arranque returns.
+    ''' </summary>
+    Sub Mientras(Of T As Form)(ByVal arranque As Action, ByVal paso As Action(Of T))
         Dim Reloj As New Timer With {.Interval = 50}
+        Dim Fallo As Exception = Nothing
+        Dim Hecho As Date = Nothing
+        Dim Recoge As Threading.ThreadExceptionEventHandler = Sub(s, e) Fallo = e.Exception
+        Dim CierraTodas As Action =
+            Sub()
+                Reloj.Stop()
+                For Each Abierta As Form In Application.OpenForms.Cast(Of Form).ToList()
+                    Abierta.Close()
+                Next
+            End Sub
+        AddHandler Application.ThreadException, Recoge
         AddHandler Reloj.Tick,
             Sub()
                 Dim Forma As T = Application.OpenForms.OfType(Of T)().FirstOrDefault()
-                If Forma IsNot Nothing AndAlso Forma.Visible Then
-                    Reloj.Stop()
-                    paso(Forma)
+                If Hecho <> Nothing Then
+                    If Now > Hecho.AddSeconds(5) Then
+                        Fallo = New TimeoutException("la pantalla sigue abierta")
+                        CierraTodas()
+                    End If
+                ElseIf Forma IsNot Nothing AndAlso Forma.Visible Then
+                    Hecho = Now
+                    Try
+                        paso(Forma)
+                    Catch ex As Exception
+                        Fallo = ex
+                        CierraTodas()
+                    End Try
                 End If
             End Sub
         Reloj.Start()
+        arranque()
+        RemoveHandler Application.ThreadException, Recoge
+        Reloj.Dispose()
+        If Fallo IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(Fallo).Throw()
     End Sub
 
     ''' <summary>Raises a control's event as a tap does, through its protected On... method.</summary>
