@@ -161,6 +161,8 @@ Partial Class vFichas
         Me.ToolBar1.Buttons.Add(Me.Actualizar)
         Me.ToolBar1.Buttons.Add(Me.Borrar)
         Me.ToolBar1.ImageList = Me.ImageList1
+        ' As on the device, the toolbar stands at the bottom, over the panel or list.
+        Me.ToolBar1.Dock = System.Windows.Forms.DockStyle.Bottom
         '
         'Primero
         '
@@ -192,9 +194,9 @@ Partial Class vFichas
         '
         'vFichas
         '
+        Me.Controls.Add(Me.ToolBar1)
         Me.Controls.Add(Me.vscPanel)
         Me.Controls.Add(Me.Panel1)
-        Me.Controls.Add(Me.ToolBar1)
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.MinimizeBox = False
         Me.Text = "GeoInventarioPDA"

@@ -47,6 +47,8 @@ Partial Class vFichasInv
         '
         Me.ToolBar1.Buttons.Add(Me.Actualizar)
         Me.ToolBar1.ImageList = Me.ImageList1
+        ' As on the device, the toolbar stands at the bottom, over the panel or list.
+        Me.ToolBar1.Dock = System.Windows.Forms.DockStyle.Bottom
         '
         'Actualizar
         '
@@ -54,8 +56,8 @@ Partial Class vFichasInv
         '
         'vFichasInv
         '
-        Me.Controls.Add(Me.Lista)
         Me.Controls.Add(Me.ToolBar1)
+        Me.Controls.Add(Me.Lista)
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.MinimizeBox = False
         Me.Text = "GeoInventarioPDA"
