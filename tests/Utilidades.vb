@@ -4,15 +4,21 @@ Public Class Utilidades
     <Fact>
     Public Sub CloseAppCierraLaVentanaDeEseTitulo()
         Nuevo()
-        Mientras(Of vCarreteras)(Sub() cInicio.Main({"EJES"}),
-            Sub(f)
-                Espera(300)
-                Dim Cierrate As New cCierrate()
-                Cierrate.CloseApp("ninguna ventana se llama asi")
-                Assert.True(f.Visible)
-                Cierrate.CloseApp(f.Text)
-            End Sub)
-        Assert.True(File.Exists("\My Documents\calvoro-data\Carreteras.txt"))
+        Dim Menu As New vMenu()
+        Menu.Show()
+        Menu.FichaActiva = "ASOI"
+        Espera(500)
+        Dim Delante As vFichasInv = Application.OpenForms.OfType(Of vFichasInv)().Single()
+        Assert.Equal(Menu.Text, Delante.Text)
+        Dim Cierrate As New cCierrate()
+        Cierrate.CloseApp("ninguna ventana se llama asi")
+        Cierrate.CloseApp(Menu.Text)
+        Espera(300)
+        Dim Visto() As Boolean = {Menu.Visible, Delante.Visible, File.Exists("\My Documents\compe-data\Fichas.txt")}
+        Cierrate.CloseApp(Menu.Text)
+        Espera(300)
+        Assert.Equal({True, False, True}, Visto)
+        Assert.Empty(Application.OpenForms)
     End Sub
 
     <Fact>

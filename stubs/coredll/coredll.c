@@ -19,12 +19,16 @@ static Display *pantalla(void)
     return d;
 }
 
-/* The shown window under w, w included, whose name is titulo; 0 when there is none. */
+/*
+ * The topmost shown window under w, w included, whose name is titulo; 0 when there is none.
+ * XQueryTree gives the children from the bottom of the stacking order to the top, so they are
+ * searched from the last one, as the device searches from the top of the Z order.
+ */
 static Window busca(Display *d, Window w, const char *titulo)
 {
     XWindowAttributes atributos;
     Window raiz, padre, *hijos = NULL, hallada = 0;
-    unsigned int n, i;
+    unsigned int n;
     char *nombre = NULL;
 
     if (XFetchName(d, w, &nombre) && nombre != NULL) {
@@ -34,8 +38,8 @@ static Window busca(Display *d, Window w, const char *titulo)
             return w;
     }
     if (XQueryTree(d, w, &raiz, &padre, &hijos, &n)) {
-        for (i = 0; i < n && hallada == 0; i++)
-            hallada = busca(d, hijos[i], titulo);
+        while (n > 0 && hallada == 0)
+            hallada = busca(d, hijos[--n], titulo);
         if (hijos != NULL)
             XFree(hijos);
     }
