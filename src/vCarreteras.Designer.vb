@@ -80,6 +80,8 @@ Partial Class vCarreteras
         Me.ToolBar1.Buttons.Add(Me.Actualizar)
         Me.ToolBar1.Buttons.Add(Me.Borrar)
         Me.ToolBar1.ImageList = Me.ImageList1
+        ' As on the device, the toolbar stands at the bottom, below the fields.
+        Me.ToolBar1.Dock = System.Windows.Forms.DockStyle.Bottom
         '
         'Primero
         '
