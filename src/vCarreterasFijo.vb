@@ -2,7 +2,8 @@ Imports System.Data.SqlServerCe
 
 ''' <summary>
 ''' The axis screen fixed on the axis whose mguid is ID. MuestraDatos shows it, and shows it again
-''' once vCarreteras's own Load has run; an ID with no row shows empty fields.
+''' once vCarreteras's own Load has run; an ID with no row shows empty fields. It shows no toolbar,
+''' whose actions move through and write vCarreteras's own rows, not this axis.
 ''' </summary>
 Public Class vCarreterasFijo
     Inherits vCarreteras
@@ -11,6 +12,7 @@ Public Class vCarreterasFijo
 
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
         MyBase.OnLoad(e)
+        ToolBar1.Visible = False
         MuestraDatos()
     End Sub
 

@@ -133,10 +133,11 @@ Public Class Pantallas
             Dim Visto() As String = Nothing
             Mientras(Of vCarreterasFijo)(Sub() cInicio.Main({"VEE/" & Id}),
                 Sub(f)
-                    Visto = {f.tNombre.Text, f.tPKIni.Text, f.tDistIni.Text, f.tPKFin.Text, f.tDistFin.Text, f.cTipo.Text}
+                    Visto = {f.tNombre.Text, f.tPKIni.Text, f.tDistIni.Text, f.tPKFin.Text, f.tDistFin.Text, f.cTipo.Text, CStr(f.ToolBar1.Visible)}
                     f.Close()
                 End Sub)
-            Assert.Equal(If(Id = 4, {"N-4", "1", "20", "30", "40", "Via Rapida"}, {"", "0", "0", "0", "0", ""}), Visto)
+            ' The fixed screen offers no toolbar: its actions work on vCarreteras's own row, not on this axis.
+            Assert.Equal(If(Id = 4, {"N-4", "1", "20", "30", "40", "Via Rapida", "False"}, {"", "0", "0", "0", "0", "", "False"}), Visto)
         Next
         cInicio.Main({"VEE/0"})
         Assert.Empty(Application.OpenForms)
