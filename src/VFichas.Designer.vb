@@ -180,6 +180,10 @@ Partial Class vFichas
         '
         Me.Ultimo.ImageIndex = 3
         '
+        'Sep1
+        '
+        Me.Sep1.Style = System.Windows.Forms.ToolBarButtonStyle.Separator
+        '
         'Nuevo
         '
         Me.Nuevo.ImageIndex = 4

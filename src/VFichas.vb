@@ -402,7 +402,7 @@ Public Class vFichas
     Private mvarEje As String
     Public Property NomEje() As String
         Get
-            NomEje = NumEje
+            NomEje = mvarEje
         End Get
         Set(ByVal Value As String)
             ' Setting the name loads that axis first, then shows it in the combo.
@@ -414,7 +414,7 @@ Public Class vFichas
     End Property
     Public Property NumEje() As Long
         Get
-            Dim MiEje As Long
+            Dim MiEje As Long = mvarGuidEje
             NumEje = MiEje
         End Get
         Set(ByVal Value As Long)
@@ -826,10 +826,10 @@ Public Class vFichas
                         mvarNuevo = False
                     Else
                         ' Answering No discards the entered values and returns to the first
-                        ' record.
+                        ' record, or stays in new mode when the axis has none.
                         iPosicActual = 0
-                        CargaDatos()
                         mvarNuevo = False
+                        CargaDatos()
                     End If
                 Case 7
                     If Not mvarNuevo Then

@@ -145,10 +145,10 @@ Public Class cBD
                 Cargaprevio(nFila, nDatos, "Combos")
 
                 'Meter datos del Excel.
-                For i = 0 To iUBound - 1
-                    ' This copies fields 0 to iUBound - 1, so with 5 fields only columns 0 to 3
-                    ' are filled and the fifth keeps its Cargaprevio value. A text that does not
-                    ' convert to the column type throws here.
+                For i = 0 To iUBound
+                    ' This copies fields 0 to iUBound, so with 5 fields columns 0 to 4 are filled,
+                    ' the tooltip included. A text that does not convert to the column type
+                    ' throws here.
                     nFila(i) = Linea(i)
                 Next
 

@@ -263,16 +263,17 @@ Public Class cInicio
                                 Case "Combo"
                                     aCadena = aCadena & vbTab & dr2("Textos")
                                     ' Each combo needs its own alias of Combos, numbered by how
-                                    ' many Combo rows came before. For example, the third one adds
-                                    ' Combos_3.Valor AS MiCombo3, joined on Catalogo.Combo3.
+                                    ' many Combo rows came before, joined on its own Catalogo
+                                    ' column. For example, the third one, Combo5, adds
+                                    ' Combos_3.Valor AS MiCombo3, joined on Catalogo.Combo5.
                                     If ColCmb = 1 Then
                                         sCadSql2 += ",Combos.Valor AS MiCombo" & ColCmb
                                         ' A left join keeps records whose combo value has no match
                                         ' in Combos.
-                                        sJoin += "  LEFT OUTER JOIN Combos ON Catalogo.Combo1 = Combos.miID"
+                                        sJoin += "  LEFT OUTER JOIN Combos ON Catalogo." & dr2("CampoBD") & " = Combos.miID"
                                     Else
                                         sCadSql2 += ",Combos_" & ColCmb & ".Valor AS MiCombo" & ColCmb
-                                        sJoin += "  LEFT OUTER JOIN Combos Combos_" & ColCmb & " ON Catalogo.Combo" & ColCmb & " = Combos_" & ColCmb & ".miID"
+                                        sJoin += "  LEFT OUTER JOIN Combos Combos_" & ColCmb & " ON Catalogo." & dr2("CampoBD") & " = Combos_" & ColCmb & ".miID"
                                     End If
                                     ColCmb = ColCmb + 1
 

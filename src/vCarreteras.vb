@@ -123,9 +123,10 @@ Public Class vCarreteras
                     CargaDatos()
                     mvarNuevo = False
                 Else
+                    ' With no rows, CargaDatos leaves the form in new mode.
                     iPosicActual = 0
-                    CargaDatos()
                     mvarNuevo = False
+                    CargaDatos()
                 End If
             Case 7  'Borrar
                 If Not mvarNuevo Then

@@ -60,14 +60,18 @@ Partial Public Class vExporta
         Cursor.Current = Cursors.WaitCursor
         Dim fecha, nfichero, minombre, midato As String
         Dim IdFicha As Long
-        ' If several items are selected, the last one wins. If none is selected, IdFicha stays 0
-        ' and the export still runs.
+        ' If several items are selected, the last one wins. If none is selected, nfichero stays
+        ' Nothing and nothing is exported, so the day's file is left as it is.
         For Each Itemx As ListViewItem In Me.Lista.Items
             If (Itemx.Selected = True) Then
                 nfichero = Itemx.SubItems(1).Text
                 IdFicha = Itemx.Text
             End If
         Next Itemx
+        If nfichero Is Nothing Then
+            Cursor.Current = Cursors.Default
+            Exit Sub
+        End If
         fecha = Format(DateTime.Now, "ddMMyy")
         nfichero = "\My Documents\envio" & fecha & ".txt"
 
@@ -102,15 +106,15 @@ Partial Public Class vExporta
             Select Case midato
                 Case "Combo"
                     minombre = minombre & vbTab & Rd("Textos")
-                    ' The i-th combo field read, in CampoBd order, is joined on Catalogo.Combo{i}.
-                    ' The first join uses the plain Combos name and later ones an alias, e.g. i =
-                    ' 2 gives Combos_2.Valor AS MiCombo2 on Catalogo.Combo2.
+                    ' Each combo field is joined on its own Catalogo column. The first join uses
+                    ' the plain Combos name and later ones an alias, e.g. the second combo read,
+                    ' Combo5, gives Combos_2.Valor AS MiCombo2 on Catalogo.Combo5.
                     If i = 1 Then
                         strSql = strSql & ",Combos.Valor AS MiCombo" & i
-                        nfichero = nfichero & "  LEFT OUTER JOIN Combos ON Catalogo.Combo1 = Combos.miID"
+                        nfichero = nfichero & "  LEFT OUTER JOIN Combos ON Catalogo." & Rd("CampoBD") & " = Combos.miID"
                     Else
                         strSql = strSql & ",Combos_" & i & ".Valor AS MiCombo" & i
-                        nfichero = nfichero & "  LEFT OUTER JOIN Combos Combos_" & i & " ON Catalogo.Combo" & i & " = Combos_" & i & ".miID"
+                        nfichero = nfichero & "  LEFT OUTER JOIN Combos Combos_" & i & " ON Catalogo." & Rd("CampoBD") & " = Combos_" & i & ".miID"
                     End If
                     i = i + 1
                 Case "Label"

@@ -10,8 +10,9 @@ Public Class vFichasInv
 #Region " Código generado por el Diseñador de Windows Forms "
 
     ''' <summary>
-    ''' Original Icono value of each row, indexed by its position in Lista. The toolbar handler
-    ''' compares against it, so rows must stay in load order. Slots run from 0 to 100.
+    ''' Icono value last loaded or saved for each row, indexed by its position in Lista. The
+    ''' toolbar handler compares against it, so rows must stay in load order. It holds one slot
+    ''' per row loaded.
     ''' </summary>
     Private mvarMisIDs(100) As Long
 
@@ -58,6 +59,7 @@ Public Class vFichasInv
             ' The item text carries mguid, which the toolbar handler reads back as the key for its
             ' update.
             lstMagen.Text = oReader.Item("mguid")
+            ReDim Preserve mvarMisIDs(i)
             mvarMisIDs(i) = oReader.Item("icono")
             i = i + 1
             strValor = oReader.Item("valor")
@@ -100,8 +102,8 @@ Public Class vFichasInv
                 Else
                     mStado = 1
                 End If
-                ' Only rows whose box state differs from the loaded value are written. A row
-                ' loaded with 1 and now checked gets Icono = 0.
+                ' Only rows whose box state differs from the last loaded or saved value are
+                ' written. A row loaded with 1 and now checked gets Icono = 0.
                 If (mStado <> mvarMisIDs(i)) Then
                     strSQL = "Update RubricasCon set Icono = @Icono WHERE (MGuid = @MGuid)"
 
@@ -111,6 +113,7 @@ Public Class vFichasInv
                     ' SubItems(0) is the item text, that is the mguid.
                     mCmd.Parameters.AddWithValue("@MGuid", CLng(lstMagen.SubItems(0).Text))
                     mCmd.ExecuteNonQuery()
+                    mvarMisIDs(i) = mStado
 
                 End If
                 i = i + 1

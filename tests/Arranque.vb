@@ -8,7 +8,7 @@ Public Class Arranque
         Assert.Equal(Lee("\Program Files\PocketInvGis\rubricascon.txt").Length, Consulta("SELECT * FROM RubricasCon").Count)
         Assert.Equal(Lee("\Program Files\PocketInvGis\infcontroles.txt").Length, Consulta("SELECT * FROM InfControles").Count)
         Assert.Equal(Lee("\Program Files\PocketInvGis\combos.txt").Length, Consulta("SELECT * FROM Combos").Count)
-        Assert.Equal({"Obligacion", 3}, Consulta("SELECT Valor, MiID FROM Combos WHERE Valor = 'Obligacion'")(0))
+        Assert.Equal({"Obligacion", 3, "Obligacion"}, Consulta("SELECT Valor, MiID, ToolTipText FROM Combos WHERE Valor = 'Obligacion'")(0))
         Assert.Equal(True, Consulta("SELECT Visible FROM InfControles")(0)(0))
     End Sub
 
@@ -33,7 +33,9 @@ Public Class Arranque
         Nuevo()
         Ejecuta("INSERT INTO Ejes (MGuid, Nombre) VALUES (3, 'A-6')")
         Ejecuta("INSERT INTO Ejes (MGuid, Nombre) VALUES (4, 'N-1')")
-        Ejecuta("INSERT INTO Catalogo (MGuid, IdEje, CodigoFicha, PK, Boole1, Combo1, Combo2, Numer1, Texto1, Fecha1) VALUES (1, 3, 1, '2+10-2+20', 1, 2, 255, 2.5, 'R-101', '2026-03-04')")
+        ' The type's second combo, Estado, is its Combo3, not Combo2.
+        Ejecuta("UPDATE InfControles SET CampoBd = 'Combo3' WHERE Rubrica = 1 AND CampoBd = 'Combo2'")
+        Ejecuta("INSERT INTO Catalogo (MGuid, IdEje, CodigoFicha, PK, Boole1, Combo1, Combo2, Numer1, Texto1, Fecha1) VALUES (1, 3, 1, '2+10-2+20', 1, 2, 4, 2.5, 'R-101', '2026-03-04')")
         Ejecuta("INSERT INTO Catalogo (MGuid, IdEje, CodigoFicha, PK) VALUES (2, 4, 1, '5+0-5+0')")
         Ejecuta("INSERT INTO Catalogo (MGuid, IdEje, CodigoFicha, PK) VALUES (3, 3, 2, '7+0-7+0')")
         cInicio.Main({"ENVI/1/3"})

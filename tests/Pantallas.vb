@@ -27,6 +27,17 @@ Public Class Pantallas
     <Fact>
     Public Sub EjesAltaEdicionNavegacionYBaja()
         Nuevo()
+        ' With no axes, a save answered No keeps the screen in new mode.
+        Mientras(Of vCarreteras)(Sub() cInicio.Main({"EJES"}),
+            Sub(f)
+                Using Contesta(DialogResult.No)
+                    Pulsa(f.ToolBar1, 6)
+                End Using
+                Using Contesta(DialogResult.Yes)
+                    Pulsa(f.ToolBar1, 7)
+                End Using
+                f.Close()
+            End Sub)
         Ejecuta("INSERT INTO Ejes (MGuid, Nombre, PKInicial, MetrosInicial, PKFinal, MetrosFinal, Tipo) VALUES (9, 'A-6', 0, 0, 10, 0, 0)")
         Mientras(Of vCarreteras)(Sub() cInicio.Main({"EJES"}),
             Sub(f)
@@ -73,7 +84,12 @@ Public Class Pantallas
                 Lanza(f.Lista, "ItemActivate", EventArgs.Empty)
                 Dim Ficha As vFichas = Application.OpenForms.OfType(Of vFichas)().Single()
                 Ficha.CEjes.SelectedIndex = 0
+                ' On an axis with no records, a save answered No keeps the form in new mode.
+                Using Contesta(DialogResult.No)
+                    Pulsa(Ficha.ToolBar1, 6)
+                End Using
                 Using Contesta(DialogResult.Yes)
+                    Pulsa(Ficha.ToolBar1, 7)
                     For Each Si As String In {"Si", "No", "", "Si"}
                         Pulsa(Ficha.ToolBar1, 5)
                         Ficha.tPKIni.Value = 12
@@ -108,7 +124,7 @@ Public Class Pantallas
         Ejecuta("INSERT INTO Catalogo (MGuid, IdEje, CodigoFicha, PK, Boole1, Combo1, Combo2, Numer1, Texto1, Fecha1) VALUES (2, 3, 1, '12+35-13+20', 2, 3, 255, 4.5, 'R-7', '2026-05-06')")
         Mientras(Of vFichas)(Sub() cInicio.Main({"VER/2"}),
             Sub(f)
-                Assert.Equal("A-6", f.CEjes.Text)
+                Assert.Equal({"A-6", "A-6", "3"}, {f.CEjes.Text, f.NomEje, CStr(f.NumEje)})
                 Assert.Equal({"2", "12", "35", "13", "20"}, {f.tGuid.Text, f.tPKIni.Text, f.tDistIni.Text, f.tPKFin.Text, f.tDistFin.Text})
                 Assert.Equal({"No", "Obligacion", "", "R-7"}, {f.MisBoolenos(0).Text, f.MisCombos(0).Text, f.MisCombos(1).Text, f.MisCadenas(0).Text})
                 Assert.Equal(4.5D, f.MisNumeros(0).Value)
@@ -146,27 +162,39 @@ Public Class Pantallas
     <Fact>
     Public Sub AsignacionDeFichasGuardaIconoYFichas()
         Nuevo()
+        ' More than a hundred and one types, all inactive, listed after the three shipped ones.
+        For Id As Integer = 4 To 110
+            Ejecuta("INSERT INTO RubricasCon (MGuid, Valor, Icono) VALUES (" & Id & ", 'Z" & Id & "', 1)")
+        Next
         Mientras(Of vFichasInv)(Sub() cInicio.Main({"ASOI"}),
             Sub(f)
-                Assert.Equal({False, True, True}, f.Lista.Items.Cast(Of ListViewItem).Select(Function(i) i.Checked))
+                Assert.Equal({False, True, True, False}, f.Lista.Items.Cast(Of ListViewItem).Take(4).Select(Function(i) i.Checked))
                 f.Lista.Items(0).Checked = True
                 f.Lista.Items(1).Checked = False
                 Pulsa(f.ToolBar1, 0)
+                ' A change saved and then undone is saved again.
+                f.Lista.Items(0).Checked = False
+                Pulsa(f.ToolBar1, 0)
                 f.Close()
             End Sub)
-        Assert.Equal({New Object() {1, 0}, New Object() {2, 1}, New Object() {3, 0}}, Consulta("SELECT MGuid, Icono FROM RubricasCon ORDER BY MGuid"))
-        Assert.Equal({"1" & vbTab & "Senales", "3" & vbTab & "Barreras"}, Lee("\My Documents\compe-data\Fichas.txt"))
+        Assert.Equal({New Object() {1, 0}, New Object() {2, 1}, New Object() {3, 1}}, Consulta("SELECT MGuid, Icono FROM RubricasCon WHERE MGuid < 4 ORDER BY MGuid"))
+        Assert.Equal({"1" & vbTab & "Senales"}, Lee("\My Documents\compe-data\Fichas.txt"))
     End Sub
 
     <Fact>
     Public Sub ExportaEscribeElFicheroDelDia()
         Nuevo()
         Ejecuta("INSERT INTO Ejes (MGuid, Nombre) VALUES (3, 'A-6')")
-        Ejecuta("INSERT INTO Catalogo (MGuid, IdEje, CodigoFicha, PK, Boole1, Combo1, Numer1, Numer2, Texto1, Fecha1) VALUES (1, 3, 2, '1+0-1+0', 1, 8, 0.5, 12, 'limpio', '2026-01-01')")
+        ' The type's one combo is its Combo2, not Combo1.
+        Ejecuta("UPDATE InfControles SET CampoBd = 'Combo2' WHERE Rubrica = 2 AND CampoBd = 'Combo1'")
+        Ejecuta("INSERT INTO Catalogo (MGuid, IdEje, CodigoFicha, PK, Boole1, Combo1, Combo2, Numer1, Numer2, Texto1, Fecha1) VALUES (1, 3, 2, '1+0-1+0', 1, 7, 8, 0.5, 12, 'limpio', '2026-01-01')")
         Dim Exporta As New vExporta()
         Exporta.Show()
         Exporta.Lista.Items(0).Selected = True
         Using Contesta(DialogResult.OK)
+            Exporta.bExporta.PerformClick()
+            ' A second press with nothing selected leaves the day's file as it is.
+            Exporta.Lista.Items(0).Selected = False
             Exporta.bExporta.PerformClick()
         End Using
         Exporta.Close()
