@@ -16,10 +16,6 @@ Public Class cCierrate
     ''' returns quietly when no such window exists.
     ''' </summary>
     Public Sub CloseApp(ByVal title As String)
-        ' These locals hide the class constants and have the same values: 274 and 61536.
-        Const WM_SYSCOMMAND As Integer = &H112
-        Const SC_CLOSE As Integer = &HF060
-
         Dim hWnd As IntPtr = FindWindow(Nothing, title)
         If hWnd.Equals(IntPtr.Zero) Then
             Exit Sub
