@@ -414,8 +414,7 @@ Public Class vFichas
     End Property
     Public Property NumEje() As Long
         Get
-            Dim MiEje As Long = mvarGuidEje
-            NumEje = MiEje
+            NumEje = mvarGuidEje
         End Get
         Set(ByVal Value As Long)
             CEjes.Text = DameValorEje(Value)

@@ -453,7 +453,7 @@ Public Class cBD
                     oDataRow(nombre) = CByte(0)
                     ' Chars, use a space
                 ElseIf MiTipo = "System.Char" Then
-                    oDataRow(nombre) = CChar(Chr(32))
+                    oDataRow(nombre) = Chr(32)
                     ' DateTimes, use Now
                 ElseIf MiTipo = "System.DateTime" OrElse _
                     MiTipo = "System.TimeSpam" Then
@@ -465,14 +465,14 @@ Public Class cBD
                     MiTipo = "System.Single" Then
                     ' The integer 0 is converted to the column's floating or decimal type when
                     ' stored.
-                    oDataRow(nombre) = CInt(0)
+                    oDataRow(nombre) = 0
                     ' Other numbers, set 0
                 Else
                     ' This also matches Int16, Int32 and Int64 column types.
                     If dcTemp.DataType.ToString.IndexOf("System.Int") > -1 Then
-                        oDataRow(nombre) = CInt(0)
+                        oDataRow(nombre) = 0
                     ElseIf dcTemp.DataType.ToString.IndexOf("System.UInt") > -1 Then
-                        oDataRow(nombre) = CInt(0)
+                        oDataRow(nombre) = 0
                     End If
                 End If
             End If

@@ -242,11 +242,11 @@ Public Class vCarreteras
         For ix = 0 To oDataSet.Tables("EjesX").Columns.Count - 1
             odataColumn = oDataSet.Tables("EjesX").Columns(ix)
             If Not odataColumn.AutoIncrement Then
-                Select Case CStr(odataColumn.DataType.ToString)
+                Select Case odataColumn.DataType.ToString
                     Case "System.String"
                         oDataRow(ix) = odataColumn.ColumnName
                     Case "System.Boolean"
-                        oDataRow(ix) = (False)
+                        oDataRow(ix) = False
                     Case "System.Byte", "System.SByte"
                         oDataRow(ix) = CByte(0)
                     Case "System.Char"
@@ -254,7 +254,7 @@ Public Class vCarreteras
                     Case "System.DateTime", "System.TimeSpam"
                         oDataRow(ix) = Now
                     Case "System.Decimal", "System.Double", "System.Single"
-                        oDataRow(ix) = (0)
+                        oDataRow(ix) = 0
                     Case Else
                         If odataColumn.DataType.ToString.IndexOf("System.Int") > -1 Then
                             oDataRow(ix) = 0
