@@ -126,7 +126,7 @@ Public Class cBD
 
             Lista = Lector.ReadLine
 
-            Linea = Split(Lista, Chr(9))
+            Linea = Split(Lista, vbTab)
 
             ' The field count of the first line is used for every line; for example, 5 fields give
             ' 4 here.
@@ -161,7 +161,7 @@ Public Class cBD
                 Lista = Lector.ReadLine
 
                 'Separamos las columnas con un array.
-                Linea = Split(Lista, Chr(9))
+                Linea = Split(Lista, vbTab)
 
             End While
 
@@ -207,7 +207,7 @@ Public Class cBD
 
             Lista = Lector.ReadLine
 
-            Linea = Split(Lista, Chr(9))
+            Linea = Split(Lista, vbTab)
 
             iUBound = (UBound(Linea)) 'Averiguo numero de columnas
 
@@ -252,7 +252,7 @@ Public Class cBD
                 Lista = Lector.ReadLine
 
                 'Separamos las columnas con un array.
-                Linea = Split(Lista, Chr(9))
+                Linea = Split(Lista, vbTab)
 
             End While
 
@@ -298,7 +298,7 @@ Public Class cBD
 
             Lista = Lector.ReadLine
 
-            Linea = Split(Lista, Chr(9))
+            Linea = Split(Lista, vbTab)
 
             iUBound = (UBound(Linea)) 'Averiguo numero de columnas
 
@@ -328,7 +328,7 @@ Public Class cBD
                 Lista = Lector.ReadLine
 
                 'Separamos las columnas con un array.
-                Linea = Split(Lista, Chr(9))
+                Linea = Split(Lista, vbTab)
 
             End While
 
@@ -374,7 +374,7 @@ Public Class cBD
 
             Lista = Lector.ReadLine
 
-            Linea = Split(Lista, Chr(9))
+            Linea = Split(Lista, vbTab)
 
             iUBound = (UBound(Linea)) 'Averiguo numero de columnas
 
@@ -405,7 +405,7 @@ Public Class cBD
                 Lista = Lector.ReadLine
 
                 'Separamos las columnas con un array.
-                Linea = Split(Lista, Chr(9))
+                Linea = Split(Lista, vbTab)
 
             End While
 
@@ -532,7 +532,7 @@ Public Class cBD
 
             Lista = Lector.ReadLine
 
-            Linea = Split(Lista, Chr(9))
+            Linea = Split(Lista, vbTab)
             iUBound = (UBound(Linea)) 'Averiguo numero de columnas
 
             ContadorL = 1
@@ -564,7 +564,7 @@ Public Class cBD
                 Lista = Lector.ReadLine
 
                 'Separamos las columnas con un array.
-                Linea = Split(Lista, Chr(9))
+                Linea = Split(Lista, vbTab)
 
             End While
 

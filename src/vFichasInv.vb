@@ -159,7 +159,7 @@ Public Class vFichasInv
 
         While oReader.Read = True
             ' One line per active sheet: mGuid, a tab, then Valor.
-            registro = oReader.Item("mGuid") & Chr(9) & oReader.Item("Valor")
+            registro = oReader.Item("mGuid") & vbTab & oReader.Item("Valor")
             FicheroS.WriteLine(registro)
 
         End While
