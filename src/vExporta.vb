@@ -34,15 +34,15 @@ Partial Public Class vExporta
         miCn.Open()
         Dim cmd As SqlCeCommand = _
             New SqlCeCommand("select * from RubricasCon where icono = 0 order by valor", miCn)
-        Dim douRd As SqlCeDataReader = cmd.ExecuteReader()
+        Dim Rd As SqlCeDataReader = cmd.ExecuteReader()
 
         Dim Itemx As ListViewItem
         Dim minombre As String
-        While (douRd.Read())
+        While (Rd.Read())
             Itemx = New ListViewItem
-            Itemx.Text = douRd("mguid")
+            Itemx.Text = Rd("mguid")
 
-            minombre = douRd("valor")
+            minombre = Rd("valor")
             Itemx.SubItems.Add(minombre)
             Itemx.ImageIndex = 0
             Lista.Items.Add(Itemx)
@@ -50,8 +50,8 @@ Partial Public Class vExporta
         End While
 
         Lista.Refresh()
-        douRd.Close()
-        douRd = Nothing
+        Rd.Close()
+        Rd = Nothing
         miCn.Close()
         miCn = Nothing
     End Sub

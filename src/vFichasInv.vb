@@ -14,7 +14,7 @@ Public Class vFichasInv
     ''' toolbar handler compares against it, so rows must stay in load order. It holds one slot
     ''' per row loaded.
     ''' </summary>
-    Private mvarMisIDs(100) As Long
+    Private mvarMisIconos(100) As Long
 
     Public Sub New()
         MyBase.New()
@@ -47,7 +47,7 @@ Public Class vFichasInv
         Dim oReader As SqlCeDataReader
 
         ' All sheets are listed, active or not. Ordering by valor fixes the row order that
-        ' mvarMisIDs is indexed by.
+        ' mvarMisIconos is indexed by.
         CadSQL = "select * from RubricasCon order by valor"
         Conex = New SqlCeConnection("data source=\My Documents\InventarioP.sdf")
         Conex.Open()
@@ -59,8 +59,8 @@ Public Class vFichasInv
             ' The item text carries mguid, which the toolbar handler reads back as the key for its
             ' update.
             lstMagen.Text = oReader.Item("mguid")
-            ReDim Preserve mvarMisIDs(i)
-            mvarMisIDs(i) = oReader.Item("icono")
+            ReDim Preserve mvarMisIconos(i)
+            mvarMisIconos(i) = oReader.Item("icono")
             i = i + 1
             strValor = oReader.Item("valor")
             lstMagen.SubItems.Add(strValor)
@@ -94,7 +94,7 @@ Public Class vFichasInv
             Conex = New SqlCeConnection("data source=\My Documents\InventarioP.sdf")
             Conex.Open()
             i = 0
-            ' Items are walked in the same order CargaFichas filled mvarMisIDs, so i pairs each
+            ' Items are walked in the same order CargaFichas filled mvarMisIconos, so i pairs each
             ' row with its loaded Icono.
             For Each lstMagen In Lista.Items
                 If (lstMagen.Checked() = True) Then
@@ -104,7 +104,7 @@ Public Class vFichasInv
                 End If
                 ' Only rows whose box state differs from the last loaded or saved value are
                 ' written. A row loaded with 1 and now checked gets Icono = 0.
-                If (mStado <> mvarMisIDs(i)) Then
+                If (mStado <> mvarMisIconos(i)) Then
                     strSQL = "Update RubricasCon set Icono = @Icono WHERE (MGuid = @MGuid)"
 
                     mCmd = New SqlCeCommand(strSQL, Conex)
@@ -113,7 +113,7 @@ Public Class vFichasInv
                     ' SubItems(0) is the item text, that is the mguid.
                     mCmd.Parameters.AddWithValue("@MGuid", CLng(lstMagen.SubItems(0).Text))
                     mCmd.ExecuteNonQuery()
-                    mvarMisIDs(i) = mStado
+                    mvarMisIconos(i) = mStado
 
                 End If
                 i = i + 1
